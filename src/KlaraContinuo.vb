@@ -95,13 +95,12 @@ Public Class KlaraContinuo : Implements CastaNet.ICNStation
         Dim sTime As String, composer As String, tuneNameFull As String
         Dim tuneName As String, player As String, cdNo As String, tuneInfo() As String
 
-        Dim st As String, tn As String
+        Dim tn As String
         Dim sTimeComp() As String
         ' Fields split only where " - " is followed by a line feed, so a plain " - " inside a
         ' title stays in that field.
         Dim sepaStr() As String = {" - " & vbLf}
         Dim tnCp() As String
-        Dim tuneNamePlayerCd() As String
         Dim idx As Integer = 0
         Do
             '曲情報取得
