@@ -78,8 +78,8 @@ Public Class KlaraContinuo : Implements CastaNet.ICNStation
     Public Function PlayListUrl(ByVal dTimeJpn As Date) As String Implements CastaNet.ICNStation.PlayListUrl
         ' The Japan time is shifted by TimeDiff hours before formatting, so 05:00 with the default
         ' -7 becomes 22:00 of the previous day, and that day's yyMMdd fills the placeholder.
-        Dim dTimeBel As String = dTimeJpn.AddHours(eTimeDiff).ToString("yyMMdd")
-        Return ePlayListUrlPart.Replace("@yyMMdd@", dTimeBel)
+        Dim sDateBel As String = dTimeJpn.AddHours(eTimeDiff).ToString("yyMMdd")
+        Return ePlayListUrlPart.Replace("@yyMMdd@", sDateBel)
     End Function
 
     Public Function PlayList(ByVal playListText As String, ByVal callCount As Integer, ByRef nextUrl As String) As System.Collections.Generic.List(Of String()) Implements CastaNet.ICNStation.PlayList
